@@ -26,7 +26,7 @@ Module PrivateProfileString
         l = GetPrivateProfileString(ApName, KeyName, Defaults, lpReturnedString, StringLen, Filename)
         ' The API ends the copied text with Chr(0), so the value is what precedes it, or Defaults
         ' when the key is missing.
-        GetIni = Left(lpReturnedString, InStr(lpReturnedString, Chr$(0)) - 1)
+        GetIni = Left(lpReturnedString, InStr(lpReturnedString, Chr(0)) - 1)
     End Function
 
     Sub PutIni(ByVal ApName As String, ByVal KeyName As String, _
