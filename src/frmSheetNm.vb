@@ -135,29 +135,31 @@ Public Class frmSheetNm
     Private Sub DragDropCommon(ByVal e As System.Windows.Forms.DragEventArgs)
         sbrStatus.Text = STATUS_INIT
         FORM_CONTROL(False)
-
-        ' Holds the full paths of the dropped items. DragEnterCommon lets only file drops reach
-        ' this point.
-        Dim fileName() As String = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
-        '  ファイル(単一／複数)に合わせてExcelブック／Excelシート／ダイレクトのいずれかの処理として振り分け
-        If UBound(fileName) = 0 And System.IO.File.Exists(fileName(0)) Then
-            '  ファイル(単一)
-            If StrConv(Mid(System.IO.Path.GetExtension(fileName(0)), 2, 3), vbLowerCase) = "xls" Then
-                '  Excelブック
-                Call excelBookProcess(fileName(0))
+        ' Finally re-enables the window even when a drop fails.
+        Try
+            ' Holds the full paths of the dropped items. DragEnterCommon lets only file drops reach
+            ' this point.
+            Dim fileName() As String = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
+            '  ファイル(単一／複数)に合わせてExcelブック／Excelシート／ダイレクトのいずれかの処理として振り分け
+            If UBound(fileName) = 0 And System.IO.File.Exists(fileName(0)) Then
+                '  ファイル(単一)
+                If StrConv(Mid(System.IO.Path.GetExtension(fileName(0)), 2, 3), vbLowerCase) = "xls" Then
+                    '  Excelブック
+                    Call excelBookProcess(fileName(0))
+                Else
+                    '  ファイル(複数)
+                    Call multipleFilesProcess(fileName)
+                End If
             Else
                 '  ファイル(複数)
                 Call multipleFilesProcess(fileName)
             End If
-        Else
-            '  ファイル(複数)
-            Call multipleFilesProcess(fileName)
-        End If
 
-        ' Must run after arr1 and arr2 are rebuilt so the box shows the new list.
-        txtSheetNameEdit()
-
-        FORM_CONTROL(True)
+            ' Must run after arr1 and arr2 are rebuilt so the box shows the new list.
+            txtSheetNameEdit()
+        Finally
+            FORM_CONTROL(True)
+        End Try
         txtSheetName.Focus()
     End Sub
 
@@ -200,7 +202,9 @@ Public Class frmSheetNm
             '  シート名リストの作成
             If cntSheet > 0 Then
                 For i As Integer = 1 To cntSheet
-                    ' Excel collections are 1-based.
+                    ' Excel collections are 1-based. The previous worksheet is released before the
+                    ' next one is taken; the last one is released below.
+                    If Wst IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wst)
                     Wst = CType(Shs(i), Microsoft.Office.Interop.Excel.Worksheet)
                     ' Level 1 indents after the prefix is added: prefix "・" and sheet "Sheet1"
                     ' give "  ・Sheet1".
@@ -225,6 +229,13 @@ Public Class frmSheetNm
 
         Catch ex As Exception
             '  エラー処理
+            ' A failed open or read would leave the hidden instance running, so it is quit and
+            ' released before the error goes on.
+            If Wbks IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Wbks)
+            If Exc IsNot Nothing Then
+                Exc.Quit()
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(Exc)
+            End If
             Throw
         End Try
     End Sub
@@ -252,15 +263,13 @@ Public Class frmSheetNm
     End Sub
 
     ''' <summary>
-    ''' The prefix is added only if chkPFX is checked when the list is built. A level above 0 adds
-    ''' two spaces in front of the prefix.
+    ''' Builds a line of arr1, which always carries the prefix; chkPFX picks arr1 or arr2 when it is
+    ''' shown. A level above 0 adds two spaces in front of the prefix.
     ''' </summary>
     Private Function editLine(ByVal line As String, ByVal level As Integer) As String
         Dim s As String = line
         '  取得したシート名の編集
-        If chkPFX.Checked Then
-            s = txtPFX.Text & s
-        End If
+        s = txtPFX.Text & s
         If level > 0 Then
             s = Space(2) & s
         End If

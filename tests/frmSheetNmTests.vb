@@ -84,6 +84,10 @@ Public Class frmSheetNmTests
         Assert.Equal({"<file://" & dir & ">", "a.txt", "b.txt"}, Lines)
         chkPFX.Checked = True
         Assert.Equal({"<file://" & dir & ">", "・a.txt", "・b.txt"}, Lines)
+        chkPFX.Checked = False
+        Drop(NewFile("c.txt"))
+        chkPFX.Checked = True
+        Assert.Equal({"<file://" & dir & ">", "・c.txt"}, Lines)
     End Sub
 
     <Fact>
@@ -139,6 +143,9 @@ Public Class frmSheetNmTests
         Find(Of CheckBox)("chkPFX").Checked = False
         Assert.Equal({folder, "Book1.xlsx", "Sheet1", "集計", "Data"}, Lines)
         Assert.True(Find(Of TextBox)("txtSheetName").Enabled And Find(Of Button)("cmdCopy").Enabled And Find(Of Button)("cmdClear").Enabled)
+        Assert.Throws(Of TargetInvocationException)(Sub() Drop(NewFile("broken.xlsx")))
+        Assert.True(Find(Of TextBox)("txtSheetName").Enabled And Find(Of Button)("cmdCopy").Enabled And Find(Of Button)("cmdClear").Enabled)
+        Assert.Equal(Cursors.Default, form.Cursor)
     End Sub
 
     <Fact>
