@@ -42,10 +42,10 @@ Public Class frmSheetNm
 
         ' LocalUserAppDataPath ends in a version folder, so "\.." keeps one ini file per product
         ' that later versions also read.
-        Dim strT As String = Sheetnm.PrivateProfileString.GetIni(Me.ProductName, "Top", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
-        strL = Sheetnm.PrivateProfileString.GetIni(Me.ProductName, "Left", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
-        strW = Sheetnm.PrivateProfileString.GetIni(Me.ProductName, "Width", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
-        strH = Sheetnm.PrivateProfileString.GetIni(Me.ProductName, "Height", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+        Dim strT As String = sheetNm.PrivateProfileString.GetIni(Me.ProductName, "Top", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+        strL = sheetNm.PrivateProfileString.GetIni(Me.ProductName, "Left", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+        strW = sheetNm.PrivateProfileString.GetIni(Me.ProductName, "Width", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+        strH = sheetNm.PrivateProfileString.GetIni(Me.ProductName, "Height", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
         ' The saved geometry is used only if all four values are numeric. Otherwise every value
         ' stays 0 and the designer layout is kept.
         If IsNumeric(strT) And IsNumeric(strL) And IsNumeric(strW) And IsNumeric(strH) Then
@@ -68,27 +68,27 @@ Public Class frmSheetNm
             End If
         End If
         ' Only "1" checks the box; a missing key or any other value leaves the designer default.
-        If Sheetnm.PrivateProfileString.GetIni(Me.ProductName, "CHKPFX", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini") = "1" Then
+        If sheetNm.PrivateProfileString.GetIni(Me.ProductName, "CHKPFX", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini") = "1" Then
             chkPFX.Checked = True
         End If
-        txtPFX.Text = Sheetnm.PrivateProfileString.GetIni(Me.ProductName, "TXTPFX", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+        txtPFX.Text = sheetNm.PrivateProfileString.GetIni(Me.ProductName, "TXTPFX", String.Empty, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
     End Sub
 
     Private Sub frmSheetNm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Geometry is saved only in the Normal state, because minimized or maximized bounds would
         ' restore a wrong window.
         If Me.WindowState = FormWindowState.Normal Then
-            Sheetnm.PrivateProfileString.PutIni(Me.ProductName, "Top", CStr(Me.Top), Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
-            Sheetnm.PrivateProfileString.PutIni(Me.ProductName, "Left", CStr(Me.Left), Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
-            Sheetnm.PrivateProfileString.PutIni(Me.ProductName, "Width", CStr(Me.Width), Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
-            Sheetnm.PrivateProfileString.PutIni(Me.ProductName, "Height", CStr(Me.Height), Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+            sheetNm.PrivateProfileString.PutIni(Me.ProductName, "Top", CStr(Me.Top), Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+            sheetNm.PrivateProfileString.PutIni(Me.ProductName, "Left", CStr(Me.Left), Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+            sheetNm.PrivateProfileString.PutIni(Me.ProductName, "Width", CStr(Me.Width), Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+            sheetNm.PrivateProfileString.PutIni(Me.ProductName, "Height", CStr(Me.Height), Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
         End If
         If chkPFX.Checked Then
-            Sheetnm.PrivateProfileString.PutIni(Me.ProductName, "CHKPFX", "1", Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+            sheetNm.PrivateProfileString.PutIni(Me.ProductName, "CHKPFX", "1", Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
         Else
-            Sheetnm.PrivateProfileString.PutIni(Me.ProductName, "CHKPFX", "0", Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+            sheetNm.PrivateProfileString.PutIni(Me.ProductName, "CHKPFX", "0", Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
         End If
-        Sheetnm.PrivateProfileString.PutIni(Me.ProductName, "TXTPFX", txtPFX.Text, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
+        sheetNm.PrivateProfileString.PutIni(Me.ProductName, "TXTPFX", txtPFX.Text, Application.LocalUserAppDataPath & "\..\" & Me.ProductName & ".ini")
     End Sub
 
     '  フォーム本文
