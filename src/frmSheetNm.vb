@@ -7,11 +7,11 @@ Public Class frmSheetNm
 
     ''' <summary>
     ''' Prefixed list shown while chkPFX is checked: folder line, prefixed file and sheet lines.
-    ''' arr2 holds the same entries without prefix or indent, so toggling chkPFX only re-joins them
-    ''' and never reopens the workbook.
+    ''' plainLines holds the same entries without prefix or indent, so toggling chkPFX only re-joins
+    ''' them and never reopens the workbook.
     ''' </summary>
-    Private arr1() As String
-    Private arr2() As String
+    Private prefixedLines() As String
+    Private plainLines() As String
 
     Private Sub frmSheetNm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Select Case e.KeyCode
@@ -155,7 +155,7 @@ Public Class frmSheetNm
                 Call multipleFilesProcess(fileName)
             End If
 
-            ' Must run after arr1 and arr2 are rebuilt so the box shows the new list.
+            ' Must run after prefixedLines and plainLines are rebuilt so the box shows the new list.
             txtSheetNameEdit()
         Finally
             FORM_CONTROL(True)
@@ -213,8 +213,8 @@ Public Class frmSheetNm
                 Next
             End If
 
-            arr1 = result.ToArray()
-            arr2 = lineName.ToArray()
+            prefixedLines = result.ToArray()
+            plainLines = lineName.ToArray()
 
             ' Release runs from child to parent. The workbook is closed before its reference goes,
             ' and Quit runs before the application reference is released.
@@ -258,13 +258,13 @@ Public Class frmSheetNm
             lineName.Add(System.IO.Path.GetFileName(fileName(intFileLine)))
         Next
 
-        arr1 = result.ToArray()
-        arr2 = lineName.ToArray()
+        prefixedLines = result.ToArray()
+        plainLines = lineName.ToArray()
     End Sub
 
     ''' <summary>
-    ''' Builds a line of arr1, which always carries the prefix; chkPFX picks arr1 or arr2 when it is
-    ''' shown. A level above 0 adds two spaces in front of the prefix.
+    ''' Builds a line of prefixedLines, which always carries the prefix; chkPFX picks prefixedLines or
+    ''' plainLines when it is shown. A level above 0 adds two spaces in front of the prefix.
     ''' </summary>
     Private Function editLine(ByVal line As String, ByVal level As Integer) As String
         Dim s As String = line
@@ -328,9 +328,9 @@ Public Class frmSheetNm
 
     Private Sub txtSheetNameEdit()
         If chkPFX.Checked Then
-            txtSheetName.Text = Join(arr1, vbNewLine)
+            txtSheetName.Text = Join(prefixedLines, vbNewLine)
         Else
-            txtSheetName.Text = Join(arr2, vbNewLine)
+            txtSheetName.Text = Join(plainLines, vbNewLine)
         End If
     End Sub
 
