@@ -17,13 +17,12 @@ Module PrivateProfileString
         ByVal Defaults As String, ByVal Filename As String) As String
         Dim lpReturnedString As String
         Dim StringLen As Integer
-        Dim l As Integer
 
         ' 255 characters hold at most 254 plus the terminating null, so longer values come back
         ' truncated.
         lpReturnedString = Space(255)
         StringLen = Len(lpReturnedString)
-        l = GetPrivateProfileString(ApName, KeyName, Defaults, lpReturnedString, StringLen, Filename)
+        GetPrivateProfileString(ApName, KeyName, Defaults, lpReturnedString, StringLen, Filename)
         ' The API ends the copied text with Chr(0), so the value is what precedes it, or Defaults
         ' when the key is missing.
         GetIni = Left(lpReturnedString, InStr(lpReturnedString, Chr(0)) - 1)
@@ -31,7 +30,6 @@ Module PrivateProfileString
 
     Sub PutIni(ByVal ApName As String, ByVal KeyName As String, _
               ByVal Param As String, ByVal Filename As String)
-        Dim l As Integer
-        l = WritePrivateProfileString(ApName, KeyName, Param, Filename)
+        WritePrivateProfileString(ApName, KeyName, Param, Filename)
     End Sub
 End Module

@@ -267,9 +267,8 @@ Public Class frmSheetNm
     ''' plainLines when it is shown. A level above 0 adds two spaces in front of the prefix.
     ''' </summary>
     Private Function editLine(ByVal line As String, ByVal level As Integer) As String
-        Dim s As String = line
         '  取得したシート名の編集
-        s = txtPFX.Text & s
+        Dim s As String = txtPFX.Text & line
         If level > 0 Then
             s = Space(2) & s
         End If
